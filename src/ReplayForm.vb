@@ -248,7 +248,10 @@ Public Class ReplayForm
                     m_BitmapData = m_Bitmap.LockBits(New Rectangle(0, 0, m_ArtCam.Width(), m_ArtCam.Height()), Imaging.ImageLockMode.ReadWrite, Imaging.PixelFormat.Format8bppIndexed)
                 End If
             Case 16
-                m_BitmapData = m_Bitmap.LockBits(New Rectangle(0, 0, m_ArtCam.Width(), m_ArtCam.Height()), Imaging.ImageLockMode.ReadWrite, Imaging.PixelFormat.Format16bppRgb555)
+                ' libgdiplus can neither create nor lock a 16bpp bitmap, so the 16-bit samples are
+                ' kept in a 32bpp one: replaceDisplayUpper writes them at the 16bpp row size from
+                ' Scan0, in the layout SetMonoColor reads. This bitmap is never drawn.
+                m_BitmapData = m_Bitmap.LockBits(New Rectangle(0, 0, m_ArtCam.Width(), m_ArtCam.Height()), Imaging.ImageLockMode.ReadWrite, Imaging.PixelFormat.Format32bppRgb)
             Case 24
                 m_BitmapData = m_Bitmap.LockBits(New Rectangle(0, 0, m_ArtCam.Width(), m_ArtCam.Height()), Imaging.ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
             Case 32
@@ -302,7 +305,7 @@ Public Class ReplayForm
                     setGraysacalePalette(m_Bitmap)
                 End If
             Case 16
-                m_Bitmap = New Bitmap(m_ArtCam.Width(), m_ArtCam.Height(), Imaging.PixelFormat.Format16bppRgb555)
+                m_Bitmap = New Bitmap(m_ArtCam.Width(), m_ArtCam.Height(), Imaging.PixelFormat.Format32bppRgb)
             Case 24
                 m_Bitmap = New Bitmap(m_ArtCam.Width(), m_ArtCam.Height(), Imaging.PixelFormat.Format24bppRgb)
             Case 32

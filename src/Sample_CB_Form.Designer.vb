@@ -39,6 +39,7 @@ Partial Class Sample_CB_Form
     Friend WithEvents menuDev7 As System.Windows.Forms.MenuItem
     Friend WithEvents menuDev8 As System.Windows.Forms.MenuItem
     Friend WithEvents menuSetup As System.Windows.Forms.MenuItem
+    Friend WithEvents menuSetIp As System.Windows.Forms.MenuItem
     Friend WithEvents statusBarError As System.Windows.Forms.StatusBar
     Friend WithEvents statusBarPanelERROR As System.Windows.Forms.StatusBarPanel
     Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
@@ -77,6 +78,7 @@ Partial Class Sample_CB_Form
         Me.menuStop = New System.Windows.Forms.MenuItem
         Me.menuSetup_ = New System.Windows.Forms.MenuItem
         Me.menuSetup = New System.Windows.Forms.MenuItem
+        Me.menuSetIp = New System.Windows.Forms.MenuItem
         Me.MenuItem2 = New System.Windows.Forms.MenuItem
         Me.MenuScale1x = New System.Windows.Forms.MenuItem
         Me.MenuScale2x = New System.Windows.Forms.MenuItem
@@ -187,7 +189,7 @@ Partial Class Sample_CB_Form
         'menuSetup_
         '
         Me.menuSetup_.Index = 2
-        Me.menuSetup_.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.menuSetup, Me.MenuItem2, Me.MenuScale1x, Me.MenuScale2x, Me.MenuScale3x})
+        Me.menuSetup_.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.menuSetup, Me.menuSetIp, Me.MenuItem2, Me.MenuScale1x, Me.MenuScale2x, Me.MenuScale3x})
         Me.menuSetup_.Text = "設定"
         '
         'menuSetup
@@ -195,24 +197,29 @@ Partial Class Sample_CB_Form
         Me.menuSetup.Index = 0
         Me.menuSetup.Text = "カメラ設定"
         '
+        'menuSetIp
+        '
+        Me.menuSetIp.Index = 1
+        Me.menuSetIp.Text = "IPアドレス設定"
+        '
         'MenuItem2
         '
-        Me.MenuItem2.Index = 1
+        Me.MenuItem2.Index = 2
         Me.MenuItem2.Text = "-"
         '
         'MenuScale1x
         '
-        Me.MenuScale1x.Index = 2
+        Me.MenuScale1x.Index = 3
         Me.MenuScale1x.Text = "表示倍率(1x)"
         '
         'MenuScale2x
         '
-        Me.MenuScale2x.Index = 3
+        Me.MenuScale2x.Index = 4
         Me.MenuScale2x.Text = "表示倍率(2x)"
         '
         'MenuScale3x
         '
-        Me.MenuScale3x.Index = 4
+        Me.MenuScale3x.Index = 5
         Me.MenuScale3x.Text = "表示倍率(3x)"
         '
         'MenuColorMono

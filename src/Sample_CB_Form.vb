@@ -228,8 +228,8 @@ Public Class Sample_CB_Form
     Private Sub DrawImage(ByVal NewID As UInteger)
         Dim grap As Graphics
 
-        '表示ロックの解除
-        UnLockBitmap()
+        '表示ロック(フレームはロック中のビットマップに書き込みます)
+        LockBitmap()
 
         '画像の取得
         If NewID = 0 Then NewID = m_ArtCam.GetNewID()
@@ -248,6 +248,9 @@ Public Class Sample_CB_Form
         Else
             SetMonoColor()
         End If
+
+        '表示ロックの解除(Graphics で描画する前に解除します)
+        UnLockBitmap()
 
         grap = Me.CreateGraphics
         If m_ColorMode = 1 Then
@@ -882,12 +885,12 @@ Public Class Sample_CB_Form
     '--------------------
 #Region "DLL切り替え処理"
     Private Sub menuDll384p2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuDll384p2.Click
-        m_CameraType = ARTCAM_CAMERATYPE.CAM_TV3_384p2
+        m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_384P2
         InitializeArtCam(m_CameraType)
     End Sub
 
     Private Sub menuDll640p2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuDll640p2.Click
-        m_CameraType = ARTCAM_CAMERATYPE.CAM_TV3_640p2
+        m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_640P2
         InitializeArtCam(m_CameraType)
     End Sub
 
@@ -909,10 +912,10 @@ Public Class Sample_CB_Form
             ver = m_ArtCam.GetDllVersion() And &HFFFF
 
             Select Case Type
-                Case ARTCAM_CAMERATYPE.CAM_TV3_384p2
+                Case ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_384P2
                     dllName = "384P2"
                     Type = 1
-                Case ARTCAM_CAMERATYPE.CAM_TV3_640p2
+                Case ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_640P2
                     dllName = "640P2"
                     Type = 2
             End Select
@@ -961,7 +964,7 @@ Public Class Sample_CB_Form
         For ch = 0 To 7
             Dim devName As New StringBuilder(256)
 
-            If (Type = ARTCAM_CAMERATYPE.VW2 Or Type = ARTCAM_CAMERATYPE.CAM_ACCUSP) Then
+            If (Type = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_320GIGE Or Type = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_640GIGE) Then
                 If (0 <> m_ArtCam.GetDeviceName(ch, devName, 256)) Then
                     menuDevice.MenuItems(ch).Text = devName.ToString()
                     menuDevice.MenuItems(ch).Enabled = True
@@ -996,7 +999,7 @@ Public Class Sample_CB_Form
     End Sub
 #End Region
 
-    Private Sub menuSetIp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub menuSetIp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuSetIp.Click
         Dim ipaddress(10) As Byte
         Dim ipset As New IpSetForm()
 
@@ -1014,7 +1017,7 @@ Public Class Sample_CB_Form
 
             End If
 
-        ElseIf m_CameraType = ARTCAM_CAMERATYPE.VW2 Or m_CameraType = ARTCAM_CAMERATYPE.CAM_ACCUSP Then
+        ElseIf m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_320GIGE Or m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_640GIGE Then
             m_ArtCam.Close()
 
             ipset.GetAddress(ipaddress, 6)
