@@ -36,7 +36,7 @@
 #if LIB_TYPE == 21 || LIB_TYPE == 30
 #define W 384
 #define H 288
-#elif LIB_TYPE % 2 == 1
+#elif LIB_TYPE <= 12 && LIB_TYPE % 2 == 1
 #define W 320
 #define H 240
 #else
