@@ -44,6 +44,33 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub SaveWritesEveryTypeInItsFormatAndFailsOnAPathThatCannotBeWritten()
+        Dim main = NewMainForm()
+        main.menuShotCut.PerformClick()
+        Dim name As String = NewName("types")
+        Dim saved As New Dictionary(Of Integer, Byte())
+        For type As Integer = 0 To 13
+            Dim file As String = main.GetLastFileName(name, type)
+            Assert.NotEqual(0, main.m_ArtCam.Save(New Text.StringBuilder(file), CType(type, FILESAVETYPE)))
+            saved(type) = IO.File.ReadAllBytes(file)
+        Next
+        Dim head = Function(type As Integer, count As Integer) BitConverter.ToString(saved(type), 0, count)
+        Assert.Equal("42-4D", head(0, 2))
+        Assert.Equal({"FF-D8", "FF-D8", "FF-D8"}, {head(2, 2), head(3, 2), head(4, 2)})
+        Assert.True(saved(2).Length > saved(3).Length And saved(3).Length > saved(4).Length)
+        Assert.Equal({"89-50-4E-47", "89-50-4E-47"}, {head(5, 4), head(8, 4)})
+        Assert.Equal({8, 16}, {CInt(saved(5)(24)), CInt(saved(8)(24))})
+        Assert.Equal({"49-49-2A-00", "49-49-2A-00"}, {head(6, 4), head(9, 4)})
+        Assert.Equal({1152 * H, W * H * 2, W * H, W * H, W * H * 4, W * H * 4},
+                     {1, 7, 10, 11, 12, 13}.Select(Function(t) saved(t).Length).ToArray())
+
+        Assert.Equal(0, main.m_ArtCam.Save(New Text.StringBuilder(Path.Combine(TempDir, "none", "x_I.bmp")), FILESAVETYPE.FILETYPE_IMAGE_BITMAP))
+        Pump(300)
+        Assert.Equal("指定したファイルが見つかりません", main.statusBarPanelERROR.Text)
+        main.menuClose.PerformClick()
+    End Sub
+
+    <Fact>
     Public Sub RecordingWritesWholeFramesAndTheDialogReadsItsStateBack()
         Dim main = NewMainForm()
         main.menuPreview.PerformClick()
