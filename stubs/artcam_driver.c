@@ -432,6 +432,13 @@ EXPORT float ArtThermo_GetInternalTemperature(int h, int *read)
     return (float)housing();
 }
 
+/* Unloading ends capture and the display connection. */
+__attribute__((destructor)) static void unload(void)
+{
+    stop_capture();
+    if (dpy) XCloseDisplay(dpy);
+}
+
 /* ---- Files ---- */
 
 static void put32(FILE *f, uint32_t v) { fwrite(&v, 4, 1, f); }

@@ -66,6 +66,10 @@ Public Class CameraTests
         Assert.Equal(id, main.m_ArtCam.GetNewID())
         Assert.Equal(FrameBytes(main.m_ArtCam, id, 2), Pixels(Field(main, "m_Bitmap"), PixelFormat.Format24bppRgb, 3))
         Assert.False(main.menuRec.Enabled)
+        ' No memory, or too little, is refused.
+        Assert.Equal(0, main.m_ArtCam.GetRaw(id, IntPtr.Zero, 384 * 288 * 2))
+        Assert.Equal(CInt(ARTCAMSDK_ERROR.ARTCAMSDK_PARAM), main.m_ArtCam.GetLastError())
+        Assert.Equal(0, main.m_ArtCam.GetColor(id, Field(main, "m_TempData"), 10))
         main.menuClose.PerformClick()
     End Sub
 

@@ -108,16 +108,16 @@ Module Helpers
     End Function
 
     Public Function Counts(ByVal cam As CArtCam, ByVal id As UInteger) As UShort()
-        Dim b As Byte() = FrameBytes(cam, id, 0)
-        Dim result(b.Length \ 2 - 1) As UShort
-        Buffer.BlockCopy(b, 0, result, 0, b.Length)
-        Return result
+        Return Cast(Of UShort)(FrameBytes(cam, id, 0))
     End Function
 
     Public Function Temperatures(ByVal cam As CArtCam, ByVal id As UInteger) As Single()
-        Dim b As Byte() = FrameBytes(cam, id, 1)
-        Dim result(b.Length \ 4 - 1) As Single
-        Buffer.BlockCopy(b, 0, result, 0, b.Length)
+        Return Cast(Of Single)(FrameBytes(cam, id, 1))
+    End Function
+
+    Private Function Cast(Of T As Structure)(ByVal bytes As Byte()) As T()
+        Dim result(bytes.Length \ Marshal.SizeOf(GetType(T)) - 1) As T
+        Buffer.BlockCopy(bytes, 0, result, 0, bytes.Length)
         Return result
     End Function
 End Module
