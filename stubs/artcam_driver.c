@@ -44,6 +44,8 @@
 #define H 480
 #endif
 #define N (W * H)
+#define ROW3 ((W * 3 + 3) & ~3) /* a colour row padded to 4 bytes */
+#define FRAME3 (ROW3 * H)
 #define RING 8
 #define CAMERAS 2
 #define HANDLE 1
@@ -72,7 +74,7 @@ static int table_len;
 static unsigned char thermo_set[65536], offset_set[65536];
 static unsigned char ip[4];
 static FILE *rec_file;
-static long avi_frames, avi_movi;
+static long avi_frames;
 static Display *dpy;
 static Atom post_atom;
 static const unsigned char macs[CAMERAS][6] = { { 0x00, 0x26, 0xC1, 0x00, 0x00, 0x01 }, { 0x00, 0x26, 0xC1, 0x00, 0x00, 0x02 } };
@@ -446,7 +448,7 @@ static void put32(FILE *f, uint32_t v) { fwrite(&v, 4, 1, f); }
 /* Writes the AVI headers for a frame count; the movi list follows at offset 224. */
 static void avi_header(FILE *f, long frames)
 {
-    uint32_t row = (W * 3 + 3) & ~3u, bytes = row * H, us = param[P_WAITTIME] > 0 ? param[P_WAITTIME] * 1000 : 33000;
+    uint32_t bytes = FRAME3, us = param[P_WAITTIME] > 0 ? param[P_WAITTIME] * 1000 : 33000;
     fseek(f, 0, SEEK_SET);
     fwrite("RIFF", 4, 1, f); put32(f, 216 + frames * (8 + bytes) + 8 + frames * 16); fwrite("AVI LIST", 8, 1, f);
     put32(f, 192); fwrite("hdrlavih", 8, 1, f); put32(f, 56);
@@ -470,18 +472,17 @@ static void write_rows(FILE *f, const uint16_t *raw, int form)
             if (form == 0) ((uint16_t *)line)[x] = data_at(raw, x, y);
             else if (form == 1) ((float *)line)[x] = (float)to_temperature(data_at(raw, x, y));
             else color_at(raw, x, y, line + x * 3);
-        fwrite(line, 1, form == 0 ? W * 2 : form == 1 ? W * 4 : (W * 3 + 3) & ~3, f);
+        fwrite(line, 1, form == 0 ? W * 2 : form == 1 ? W * 4 : ROW3, f);
     }
 }
 
 static void avi_close(void)
 {
-    uint32_t bytes = ((W * 3 + 3) & ~3u) * H;
     long i;
     fseek(rec_file, 0, SEEK_END);
     fwrite("idx1", 4, 1, rec_file); put32(rec_file, avi_frames * 16);
     for (i = 0; i < avi_frames; i++) {
-        fwrite("00db", 4, 1, rec_file); put32(rec_file, 0x10); put32(rec_file, 4 + i * (8 + bytes)); put32(rec_file, bytes);
+        fwrite("00db", 4, 1, rec_file); put32(rec_file, 0x10); put32(rec_file, 4 + i * (8 + FRAME3)); put32(rec_file, FRAME3);
     }
     avi_header(rec_file, avi_frames);
 }
@@ -498,14 +499,12 @@ static void stop_recording(void)
 /* Called with the lock held for each new frame while recording. */
 static void record_frame(const uint16_t *raw)
 {
-    uint32_t bytes = ((W * 3 + 3) & ~3u) * H;
     if (param[P_RECMODE] == REC_IMAGE) {
-        if (avi_movi + 8 + bytes > (long)param[P_AVIMAXSIZE] * 1024 * 1024) {
+        if ((avi_frames + 1) * (8 + FRAME3) > (long)param[P_AVIMAXSIZE] * 1024 * 1024) {
             stop_recording();
             return;
         }
-        fwrite("00db", 4, 1, rec_file); put32(rec_file, bytes);
-        avi_movi += 8 + bytes;
+        fwrite("00db", 4, 1, rec_file); put32(rec_file, FRAME3);
         avi_frames++;
     }
     write_rows(rec_file, raw, param[P_RECMODE] == REC_DATA ? 0 : param[P_RECMODE] == REC_T ? 1 : 2);
@@ -524,7 +523,7 @@ EXPORT int ArtThermo_RecA(int h, const char *name, int mode)
             return fail(E_FILENOTFOUND);
         }
         param[P_RECMODE] = mode;
-        avi_frames = avi_movi = 0;
+        avi_frames = 0;
         if (mode == REC_IMAGE) avi_header(rec_file, 0);
     }
     pthread_mutex_unlock(&lock);
