@@ -100,11 +100,12 @@ Public Class IpSetForm
             Exit Sub
         End If
 
-        ' A value above 255 does not fit in a Byte, and the conversion throws.
-        Address(0) = CType(textBoxIp_1.Text, Byte)
-        Address(1) = CType(textBoxIp_2.Text, Byte)
-        Address(2) = CType(textBoxIp_3.Text, Byte)
-        Address(3) = CType(textBoxIp_4.Text, Byte)
+        ' A value above 255 does not fit in a Byte, and keeps the earlier address as an empty box does.
+        Dim part(3) As Byte
+        If Byte.TryParse(textBoxIp_1.Text, part(0)) And Byte.TryParse(textBoxIp_2.Text, part(1)) _
+        And Byte.TryParse(textBoxIp_3.Text, part(2)) And Byte.TryParse(textBoxIp_4.Text, part(3)) Then
+            part.CopyTo(Address, 0)
+        End If
     End Sub
 
     ''' <summary>
@@ -121,13 +122,15 @@ Public Class IpSetForm
             Exit Sub
         End If
 
-        ' Parses in base 16, for example "C1" becomes 193.
-        Address(0) = Convert.ToInt32(textBoxMac_1.Text, 16)
-        Address(1) = Convert.ToInt32(textBoxMac_2.Text, 16)
-        Address(2) = Convert.ToInt32(textBoxMac_3.Text, 16)
-        Address(3) = Convert.ToInt32(textBoxMac_4.Text, 16)
-        Address(4) = Convert.ToInt32(textBoxMac_5.Text, 16)
-        Address(5) = Convert.ToInt32(textBoxMac_6.Text, 16)
+        ' Parses in base 16, for example "C1" becomes 193. A value above FF does not fit in a Byte,
+        ' and keeps the earlier address as an empty box does.
+        Dim hexStyle As Globalization.NumberStyles = Globalization.NumberStyles.AllowHexSpecifier
+        Dim part(5) As Byte
+        If Byte.TryParse(textBoxMac_1.Text, hexStyle, Nothing, part(0)) And Byte.TryParse(textBoxMac_2.Text, hexStyle, Nothing, part(1)) _
+        And Byte.TryParse(textBoxMac_3.Text, hexStyle, Nothing, part(2)) And Byte.TryParse(textBoxMac_4.Text, hexStyle, Nothing, part(3)) _
+        And Byte.TryParse(textBoxMac_5.Text, hexStyle, Nothing, part(4)) And Byte.TryParse(textBoxMac_6.Text, hexStyle, Nothing, part(5)) Then
+            part.CopyTo(Address, 0)
+        End If
     End Sub
 
     ''' <summary>

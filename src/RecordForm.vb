@@ -34,8 +34,9 @@ Public Class RecordForm
     Private Sub buttonRec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonRec.Click
         Dim sb As New System.Text.StringBuilder(1024)
 
-        ' Index 0 always sends REC_NONE with an empty buffer, whatever m_bRun holds.
-        If 0 = comboBoxRec.SelectedIndex Then
+        ' Index 0 sends REC_NONE with an empty buffer. While recording, the stop branch below
+        ' sends it and resets the button, the flag and the main menu.
+        If 0 = comboBoxRec.SelectedIndex And Not m_bRun Then
             m_ArtCam.Rec(sb, ArtCamSdk.RECMODE.REC_NONE)
         Else
             If 2 = comboBoxRec.SelectedIndex Then

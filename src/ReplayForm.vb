@@ -79,12 +79,14 @@ Public Class ReplayForm
         ' Closes any open recording and hides the slider before a still image replaces it.
         movFileClose()
         Dim ofd As OpenFileDialog = m_MainFrom.OpenFileDialogProperty("RAWファイル(*.raw)|*.raw|RAWファイル(*.dat)|*.dat")
+        ' The file is opened as soon as the dialog closes, so the dialog refuses a missing one.
+        ofd.CheckFileExists = True
         If ofd.ShowDialog = DialogResult.OK Then
             Dim fs As System.IO.FileStream
             Dim fileName As String = ofd.FileName
             fs = New System.IO.FileStream(fileName, System.IO.FileMode.Open, IO.FileAccess.Read)
             '温度イメージファイルの場合
-            If fileName.IndexOf("_I.raw") > 0 Then
+            If fileName.IndexOf("_I.raw", StringComparison.OrdinalIgnoreCase) > 0 Then
                 '温度イメージ保存ファイルの場合、RGBの３０ｂｐｐの信号処理で出来上がる。
                 CreateBitmap(24)
                 m_lConvertMono = -1
@@ -94,7 +96,7 @@ Public Class ReplayForm
                 fs.Read(buf, 0, m_DisplaySize)
                 replaceDisplayUpper(buf)
                 'rawファイルの場合
-            ElseIf fileName.IndexOf(".raw") > 0 Then
+            ElseIf fileName.IndexOf(".raw", StringComparison.OrdinalIgnoreCase) > 0 Then
                 CreateBitmap(16)
                 ' This must be set before SetMonoColor. CreateBitmap(8) and UnLockBitmap check it:
                 ' a positive value builds the 8bpp result in m_bitmapMono and leaves the 16bpp
@@ -106,7 +108,7 @@ Public Class ReplayForm
                 SetMonoColor()
 
                 'モノクロファイルの場合
-            ElseIf fileName.IndexOf("_T_C.dat") > 0 Or fileName.IndexOf("_T_B.dat") > 0 Then
+            ElseIf fileName.IndexOf("_T_C.dat", StringComparison.OrdinalIgnoreCase) > 0 Or fileName.IndexOf("_T_B.dat", StringComparison.OrdinalIgnoreCase) > 0 Then
                 '１Ｆｒａｍｅ分表示
                 CreateBitmap(8)
                 m_wBpp = 8
@@ -118,7 +120,7 @@ Public Class ReplayForm
                 ' previous mode.
                 CreateBitmap(8)
                 replaceDisplayUpper(buf)
-            ElseIf fileName.IndexOf("_T_L.dat") > 0 Then
+            ElseIf fileName.IndexOf("_T_L.dat", StringComparison.OrdinalIgnoreCase) > 0 Then
                 '絶対温度を読み込む
                 CreateBitmap(32)
                 m_wBpp = 32
@@ -127,7 +129,7 @@ Public Class ReplayForm
                 fs.Read(buf, 0, m_DisplaySize)
                 replaceDisplayUpper(buf)
                 SetMonoColor()
-            ElseIf fileName.IndexOf(".dat") > 0 Then
+            ElseIf fileName.IndexOf(".dat", StringComparison.OrdinalIgnoreCase) > 0 Then
                 '相対温度を読み込む
                 CreateBitmap(32)
                 m_wBpp = 32
@@ -148,6 +150,8 @@ Public Class ReplayForm
     Private Sub buttonLoadMov_OnClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonLoadMov.Click
         movFileClose()
         Dim ofd As OpenFileDialog = m_MainFrom.OpenFileDialogProperty("RAWファイル(*.raw)|*.raw|RAWファイル(*.dat)|*.dat")
+        ' The file is opened as soon as the dialog closes, so the dialog refuses a missing one.
+        ofd.CheckFileExists = True
         If ofd.ShowDialog = DialogResult.OK Then
             m_AviszLoadFile = ofd.FileName          ' 再生中の画像ファイル名
             Dim lFrameNum As Long                   ' ファイル中の画像数
@@ -157,12 +161,12 @@ Public Class ReplayForm
             lFrameNum = 0
             ' The stream stays open while the slider is used and is closed only by movFileClose.
             m_hAvifs = New IO.FileStream(m_AviszLoadFile, IO.FileMode.Open, IO.FileAccess.Read)
-            If m_AviszLoadFile.IndexOf(".raw") > 0 Then
+            If m_AviszLoadFile.IndexOf(".raw", StringComparison.OrdinalIgnoreCase) > 0 Then
                 ' Raw frames take 2 bytes per pixel and .dat frames take 4. Example: a
                 ' 6,144,000-byte raw file at 640x480 gives 614,400 bytes per frame, so 10 frames.
-                lFrameNum = m_hAvifs.Length / (width * height * 2)                                                      ' フレーム数を計算
-            ElseIf m_AviszLoadFile.IndexOf(".dat") > 0 Then
-                lFrameNum = m_hAvifs.Length / (width * height * 4)                                                      ' フレーム数を計算
+                lFrameNum = m_hAvifs.Length \ (width * height * 2)                                                      ' フレーム数を計算
+            ElseIf m_AviszLoadFile.IndexOf(".dat", StringComparison.OrdinalIgnoreCase) > 0 Then
+                lFrameNum = m_hAvifs.Length \ (width * height * 4)                                                      ' フレーム数を計算
             End If
             ' The slider value is the frame index, 0 to frame count - 1.
             trackBarPlayTime.SetRange(0, lFrameNum - 1)
@@ -194,7 +198,7 @@ Public Class ReplayForm
         width = m_ArtCam.Width()
         height = m_ArtCam.Height()
         If Not (0 > lFrameNo) Then
-            If m_AviszLoadFile.IndexOf(".raw") > 0 Then
+            If m_AviszLoadFile.IndexOf(".raw", StringComparison.OrdinalIgnoreCase) > 0 Then
                 ' Example: frame 3 of a 640x480 raw file starts at 3*614,400 = 1,843,200 bytes.
                 m_hAvifs.Seek(width * height * 2 * lFrameNo, IO.SeekOrigin.Begin)
                 CreateBitmap(16)
@@ -203,7 +207,7 @@ Public Class ReplayForm
                 m_hAvifs.Read(buf, 0, m_DisplaySize)
                 replaceDisplayUpper(buf)
                 SetMonoColor()
-            ElseIf m_AviszLoadFile.IndexOf(".dat") > 0 Then
+            ElseIf m_AviszLoadFile.IndexOf(".dat", StringComparison.OrdinalIgnoreCase) > 0 Then
                 m_hAvifs.Seek(width * height * 4 * lFrameNo, IO.SeekOrigin.Begin)
                 CreateBitmap(32)
                 m_wBpp = 32
@@ -298,6 +302,7 @@ Public Class ReplayForm
         Select Case bpp
             Case 8                              'データ型byte
                 If m_lConvertMono > 0 Then
+                    If Not IsNothing(m_bitmapMono) Then m_bitmapMono.Dispose()
                     m_bitmapMono = New Bitmap(m_ArtCam.Width(), m_ArtCam.Height(), Imaging.PixelFormat.Format8bppIndexed)
                     setGraysacalePalette(m_bitmapMono)
                 Else
@@ -503,8 +508,9 @@ Public Class ReplayForm
         Dim pBeforas As IntPtr = m_BitmapData.Scan0
 
         If m_lConvertMono = 3 Then
-            ' ReDim takes an upper bound, so the array holds GetDisplaySize(8)+1 bytes.
-            ReDim m_pLongsrc(GetDisplaySize(8))
+            ' A pixel's long can have four nonzero bytes, so the array holds every byte of the frame.
+            ' ReDim takes an upper bound, so it has m_DisplaySize+1 bytes.
+            ReDim m_pLongsrc(m_DisplaySize)
         End If
 
         sum = 0

@@ -280,6 +280,8 @@ Public Class Sample_CB_Form
 
         'プレビュー開始
         m_ArtCam.Preview()
+        m_bShowStop = False
+        menuStop.Text = "一時停止"
 
         ' Mode 1 (live preview) enables Save and Record, and is the only mode in which
         ' menuStop acts.
@@ -345,8 +347,9 @@ Public Class Sample_CB_Form
         menuDev7.Checked = False
         menuDev8.Checked = False
 
-        ' The caller ticks its own item after this clears all eight.
-        DrawImage()
+        ' The caller ticks its own item after this clears all eight. Nothing is drawn until
+        ' CreateBitmap has made the bitmaps.
+        If Not m_Bitmap Is Nothing Then DrawImage()
     End Sub
     Private Sub menuDev1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuDev1.Click
         DeviceChange(1)
@@ -408,6 +411,8 @@ Public Class Sample_CB_Form
         lColorMax = m_ArtCam.GetParam(ARTCAM_PARAM.PARAM_COLOR_MAX)
 
         lColorLevel = lColorMax - lColorMin
+        ' An empty range counts as one step, which splits the picture at COLOR_MIN.
+        If lColorLevel = 0 Then lColorLevel = 1
 
         pColor_Src = m_RawData
         pColor_Dst = m_BitmapMonoData.Scan0
@@ -463,6 +468,9 @@ Public Class Sample_CB_Form
 
         ' After OneShot, the captured frame is fetched and drawn once.
         DrawImage()
+
+        ' Mode 2 (snapshot) enables Save only.
+        updateMenu(2)
     End Sub
     '==================================
 
@@ -901,6 +909,8 @@ Public Class Sample_CB_Form
     Private Sub InitializeArtCam(ByVal Type As Integer)
         'DLLのロード
         m_ArtCam.FreeLibrary()
+        menuDll384p2.Checked = False
+        menuDll640p2.Checked = False
 
         Dim ch As Integer
         Dim num As Integer
@@ -936,6 +946,8 @@ Public Class Sample_CB_Form
         If 1 = Type Or 2 = Type Or 7 = Type Or 8 = Type Then
             'スナップ表示させて画面を表示されるように
             If (m_ArtCam.IsInit) Then
+                ' The bitmaps are made at this camera's size before its frame is drawn.
+                CreateBitmap()
                 m_ArtCam.OneShot()
             End If
         End If

@@ -87,6 +87,11 @@ Public Class CameraTests
         Dim expected = raw.Select(Function(v) CByte(Math.Max(0, Math.Min(255, Math.Round((CInt(v) - 3000) * 255 / 200))))).ToArray()
         Assert.Contains(CByte(255), expected)
         Assert.Equal(expected, Pixels(Field(main, "m_BitmapMono"), PixelFormat.Format8bppIndexed, 1))
+        ' An empty range splits the picture at its value.
+        cam.SetParam(ARTCAM_PARAM.PARAM_COLOR_MAX, 3000)
+        main.menuShotCut.PerformClick()
+        expected = Counts(cam, cam.GetNewID()).Select(Function(v) CByte(If(v > 3000, 255, 0))).ToArray()
+        Assert.Equal(expected, Pixels(Field(main, "m_BitmapMono"), PixelFormat.Format8bppIndexed, 1))
         main.menuClose.PerformClick()
     End Sub
 
@@ -121,6 +126,19 @@ Public Class CameraTests
         main.menuShotCut.PerformClick()
         Assert.InRange(Temperatures(main.m_ArtCam, main.m_ArtCam.GetNewID())(0), 22.5, 23.5)
         Assert.Equal(0, main.m_ArtCam.SetCameraNumber(2))
+        main.menuClose.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub ADeviceOrAnotherDriverCanBeChosenBeforeAnyPicture()
+        Dim main = NewMainForm(False)
+        main.menuDev2.PerformClick()
+        Assert.True(main.menuDev2.Checked)
+        main.menuDll384p2.PerformClick()
+        main.menuShotCut.PerformClick()
+        main.menuDll640p2.PerformClick()
+        main.menuDev1.PerformClick()
+        Assert.Equal(640, CType(Field(main, "m_Bitmap"), Bitmap).Width)
         main.menuClose.PerformClick()
     End Sub
 

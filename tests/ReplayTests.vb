@@ -38,6 +38,9 @@ Public Class ReplayTests
         Next
         Dim temps = Temperatures(cam, id)
         Dim rounded = temps.Select(Function(t) CByte(Math.Round(t, MidpointRounding.AwayFromZero))).ToArray()
+        ' Two of them again under upper-case extensions.
+        File.Copy(name + "_I.raw", name + "_upper_I.RAW", True)
+        File.Copy(name + "_D_M.raw", name + "_upper_D_M.RAW", True)
 
         WhenShown("ReplayForm", Sub(f)
                                     Dim replay = CType(f, Sample_VB.ReplayForm)
@@ -45,6 +48,8 @@ Public Class ReplayTests
                                                    WhenFileDialogShown(name + file)
                                                    Raise(button, "OnClick", EventArgs.Empty)
                                                End Sub
+                                    open("_upper_I.RAW", replay.buttonLoadImg)
+                                    Assert.Equal(FrameBytes(cam, id, 2), Pixels(Field(replay, "m_Bitmap"), PixelFormat.Format24bppRgb, 3))
                                     open("_I.raw", replay.buttonLoadImg)
                                     Assert.Equal(FrameBytes(cam, id, 2), Pixels(Field(replay, "m_Bitmap"), PixelFormat.Format24bppRgb, 3))
                                     open("_D.raw", replay.buttonLoadImg)
@@ -57,6 +62,13 @@ Public Class ReplayTests
                                     Assert.Equal({rounded.Min(), rounded.Max()}, {CByte(Field(replay, "m_lMinT")), CByte(Field(replay, "m_lMaxT"))})
                                     open("_T_F.dat", replay.buttonLoadImg)
                                     Assert.Equal({CDbl(temps.Min()), CDbl(temps.Max())}, {Field(replay, "m_fMinT"), Field(replay, "m_fMaxT")})
+                                    ' A name that does not exist is refused by the dialog, which is then cancelled.
+                                    WhenShown("MessageBoxForm", Sub(box)
+                                                                    box.Close()
+                                                                    WhenShown("DialogForm", Sub(d) CType(Field(Field(d, "owner"), "cancelButton"), Button).PerformClick())
+                                                                End Sub)
+                                    open("_missing.raw", replay.buttonLoadImg)
+                                    Assert.Equal({CDbl(temps.Min()), CDbl(temps.Max())}, {Field(replay, "m_fMinT"), Field(replay, "m_fMaxT")})
 
                                     ' Recordings: the slider moves through the frames.
                                     open("_D_M.raw", replay.buttonLoadMov)
@@ -65,10 +77,19 @@ Public Class ReplayTests
                                     replay.trackBarPlayTime.Value = 1
                                     Raise(replay.trackBarPlayTime, "OnScroll", EventArgs.Empty)
                                     Assert.Equal(Grey(Counts(cam, frames(1))), Mono(replay))
+                                    open("_upper_D_M.RAW", replay.buttonLoadMov)
+                                    Assert.Equal(2, replay.trackBarPlayTime.Maximum)
                                     open("_T_M.dat", replay.buttonLoadMov)
                                     replay.trackBarPlayTime.Value = 2
                                     Raise(replay.trackBarPlayTime, "OnScroll", EventArgs.Empty)
                                     Assert.Equal(CDbl(Temperatures(cam, frames(5)).Max()), Field(replay, "m_fMaxT"))
+
+                                    ' Below 0 C each long of a frame has four nonzero bytes.
+                                    File.WriteAllText(name + "_table.txt", "0 -100" & vbLf & "10000 0" & vbLf)
+                                    cam.SetTable(New StringBuilder(name + "_table.txt"))
+                                    Assert.NotEqual(0, cam.Save(New StringBuilder(name + "_cold_T_L.dat"), FILESAVETYPE.FILETYPE_T_LONG))
+                                    open("_cold_T_L.dat", replay.buttonLoadImg)
+                                    Assert.Equal(3, Field(replay, "m_lConvertMono"))
                                     replay.buttonClose.PerformClick()
                                 End Sub)
         main.menuItemReadData.PerformClick()

@@ -79,13 +79,15 @@ Public Class SetupAndNetworkTests
         Assert.Equal(New Byte() {127, 0, 0, 1}, address)
         Assert.False(form.GetAddress(address, 5))
 
-        ' An empty box keeps the address that was there before.
-        form = OpenIpSet(3)
-        form.m_IpAdd = New Byte() {127, 0, 0, 2}
-        form.textBoxIp_3.Text = ""
-        form.buttonOK.PerformClick()
-        form.GetAddress(address, 4)
-        Assert.Equal(New Byte() {127, 0, 0, 2}, address)
+        ' An empty box, or a part above 255, keeps the address that was there before.
+        For Each part As String In {"", "300"}
+            form = OpenIpSet(3)
+            form.m_IpAdd = New Byte() {127, 0, 0, 2}
+            form.textBoxIp_3.Text = part
+            form.buttonOK.PerformClick()
+            form.GetAddress(address, 4)
+            Assert.Equal(New Byte() {127, 0, 0, 2}, address)
+        Next
     End Sub
 
     <Fact>
@@ -101,6 +103,13 @@ Public Class SetupAndNetworkTests
         Dim address() As Byte = Nothing
         Assert.True(form.GetAddress(address, 6))
         Assert.Equal(New Byte() {0, &H26, &HC1, 0, 0, &HA}, address)
+
+        ' A part above FF keeps the address that was there before.
+        form = OpenIpSet(6)
+        form.textBoxMac_1.Text = "100"
+        form.buttonOK.PerformClick()
+        form.GetAddress(address, 6)
+        Assert.Equal(New Byte() {0, 0, 0, 0, 0, 0}, address)
     End Sub
 
     Private Function Camera(ByVal type As ARTCAM_CAMERATYPE) As CArtCam
@@ -153,6 +162,11 @@ Public Class SetupAndNetworkTests
             Assert.Equal(99, cam.GetThermoTable(counts, found))
             Assert.True(found)
             Assert.Equal(99.0F, Temperatures(cam, id)(0))
+
+            ' Once the driver is unloaded, no table call reaches it.
+            cam.FreeLibrary()
+            Assert.Equal(0, cam.SetOffsetValue(100, 3.0))
+            Assert.Equal(0, cam.GetThermoTable(counts, found))
         End Using
     End Sub
 End Class

@@ -164,6 +164,10 @@ Namespace ArtCamSdk
             m_EnumDevice = Nothing
             m_GetDeviceName = Nothing
             m_GetInternalTemperature = Nothing
+            m_SetOffsetValue = Nothing
+            m_GetOffsetValue = Nothing
+            m_SetThermoTable = Nothing
+            m_GetThermoTable = Nothing
 
         End Function
 
@@ -407,6 +411,7 @@ Namespace ArtCamSdk
                 Or IsNothing(m_SetThermoTable) _
                 Or IsNothing(m_GetThermoTable) Then
 
+                    FreeLibrary()
                     Return False
 
                 End If
