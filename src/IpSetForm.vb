@@ -1,3 +1,5 @@
+Imports Sample_VB.ArtCamSdk
+
 Public Class IpSetForm
     ''' <summary>
     ''' Read by the Load handler, so it must be set before the form is shown. The default 1 falls
@@ -18,9 +20,11 @@ Public Class IpSetForm
         Dim tmpMac() As Byte = {&H0, &H26, &HC1, &H0, &H0, &H1}
         SetFormItemMac(tmpMac)
 
-        ' Only the boxes left enabled can be edited. These types keep the IP boxes, 5 and 6 keep
-        ' the MAC boxes, and any other value disables both.
-        If m_CameraType = 3 Or m_CameraType = 4 Or m_CameraType = 9 Or m_CameraType = 10 Or m_CameraType = 11 Or m_CameraType = 12 Then
+        ' Only the boxes left enabled can be edited. The LAN types keep the IP boxes, the GigE
+        ' types keep the MAC boxes, and any other value disables both.
+        If m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_320LAN Or m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_640LAN _
+        Or m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_320LAN2 Or m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_640LAN2 _
+        Or m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_320LAN3 Or m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_640LAN3 Then
             ' シリアル
             textBoxMac_1.Enabled = False
             textBoxMac_2.Enabled = False
@@ -28,7 +32,7 @@ Public Class IpSetForm
             textBoxMac_4.Enabled = False
             textBoxMac_5.Enabled = False
             textBoxMac_6.Enabled = False
-        ElseIf m_CameraType = 5 Or m_CameraType = 6 Then
+        ElseIf m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_320GIGE Or m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_640GIGE Then
             textBoxIp_1.Enabled = False
             textBoxIp_2.Enabled = False
             textBoxIp_3.Enabled = False

@@ -61,13 +61,13 @@ Public Class Sample_CB_Form
     '　メインウィンドウへ送られたカメラからのメッセージ(UserMessage)にたいして処理を行います
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         ' These messages reach this form because InitializeArtCam passes its handle to
-        ' Initialize. For 32771, LParam carries the error code that DisplayErrorMsg turns into
+        ' Initialize. For WM_ERROR, LParam carries the error code that DisplayErrorMsg turns into
         ' text.
-        If m.Msg = 32771 Then
+        If m.Msg = DLL_MESSAGE.WM_ERROR Then
             DisplayErrorMsg(m.LParam)
         End If
         ' The FPS parameter is in hundredths: 2997 shows as 29.97.
-        If m.Msg = 32770 Then
+        If m.Msg = DLL_MESSAGE.WM_GRAPHPAINT Then
             StatusBarFps.Text = "FPS: " + ((m_ArtCam.GetParam(ARTCAM_PARAM.PARAM_FPS)) / 100).ToString()
 
             UnLockBitmap()
@@ -652,37 +652,37 @@ Public Class Sample_CB_Form
         ' A code outside 1 to 11 leaves sIme empty, which clears the panel.
         Dim sIme As String = ""
 
-        If mss.ToInt32() = 1 Then '(1 = PARAM_INITIALIZE(Initialize関数、Camera関数を使用してください))
+        If mss.ToInt32() = ARTCAMSDK_ERROR.ARTCAMSDK_NOT_INITIALIZE Then '(1 = PARAM_INITIALIZE(Initialize関数、Camera関数を使用してください))
             sIme = "初期化されてません"
         End If
-        If mss.ToInt32() = 2 Then '(2 = PARAM_LISTED(利用不可能なデバイスにアクセスしようとしました))
+        If mss.ToInt32() = ARTCAMSDK_ERROR.ARTCAMSDK_DISABLEDDEVICE Then '(2 = PARAM_LISTED(利用不可能なデバイスにアクセスしようとしました))
             sIme = "利用不可能なデバイスにアクセスしようとしました"
         End If
-        If mss.ToInt32() = 3 Then '(3 = PARAM_FAIL(映像取り込みで失敗))
+        If mss.ToInt32() = ARTCAMSDK_ERROR.ARTCAMSDK_CAPTURE Then '(3 = PARAM_FAIL(映像取り込みで失敗))
             sIme = "映像取り込みで失敗"
         End If
-        If mss.ToInt32() = 4 Then '(4 = PARAM_SHORTFALL(デバイスが消失))
+        If mss.ToInt32() = ARTCAMSDK_ERROR.ARTCAMSDK_CAPTURELOST Then '(4 = PARAM_SHORTFALL(デバイスが消失))
             sIme = "デバイスが消失"
         End If
-        If mss.ToInt32() = 5 Then '(5 = PARAM_SEGMENT(引数が異常です))
+        If mss.ToInt32() = ARTCAMSDK_ERROR.ARTCAMSDK_PARAM Then '(5 = PARAM_SEGMENT(引数が異常です))
             sIme = "引数が異常です"
         End If
-        If mss.ToInt32() = 6 Then '(6 = PARAM_MEMORY(イメージ転送に十分なメモリを確保していない又はメモリの確保に失敗))
+        If mss.ToInt32() = ARTCAMSDK_ERROR.ARTCAMSDK_OUTOFMEMORY Then '(6 = PARAM_MEMORY(イメージ転送に十分なメモリを確保していない又はメモリの確保に失敗))
             sIme = "イメージ転送に十分なメモリを確保していない又はメモリの確保に失敗"
         End If
-        If mss.ToInt32() = 7 Then '(7 = PARAM_THREAD(画像取り込み用スレッド作成に失敗))
+        If mss.ToInt32() = ARTCAMSDK_ERROR.ARTCAMSDK_CREATETHREAD Then '(7 = PARAM_THREAD(画像取り込み用スレッド作成に失敗))
             sIme = "画像取り込み用スレッド作成に失敗"
         End If
-        If mss.ToInt32() = 8 Then '(8 = PARAM_SETUPFAIL(カメラ（デバイス）の設定でエラー))
+        If mss.ToInt32() = ARTCAMSDK_ERROR.ARTCAMSDK_CAMERASET Then '(8 = PARAM_SETUPFAIL(カメラ（デバイス）の設定でエラー))
             sIme = "カメラ（デバイス）の設定でエラー"
         End If
-        If mss.ToInt32() = 9 Then '(9 = PARAM_FILE(指定したファイルが見つかりません))
+        If mss.ToInt32() = ARTCAMSDK_ERROR.ARTCAMSDK_FILENOTFOUND Then '(9 = PARAM_FILE(指定したファイルが見つかりません))
             sIme = "指定したファイルが見つかりません"
         End If
-        If mss.ToInt32() = 10 Then '(10 = PARAM_NOSUPPORT(この機能はサポートされていません))
+        If mss.ToInt32() = ARTCAMSDK_ERROR.ARTCAMSDK_UNSUPPORTED Then '(10 = PARAM_NOSUPPORT(この機能はサポートされていません))
             sIme = "この機能はサポートされていません"
         End If
-        If mss.ToInt32() = 11 Then '(11 = PARAM_UNKNOWN(不明のエラー))
+        If mss.ToInt32() = ARTCAMSDK_ERROR.ARTCAMSDK_UNKNOWN Then '(11 = PARAM_UNKNOWN(不明のエラー))
             sIme = "不明のエラー"
         End If
 
@@ -1018,7 +1018,9 @@ Public Class Sample_CB_Form
         ipset.m_CameraType = m_CameraType
         ipset.ShowDialog()
 
-        If m_CameraType = 3 Or m_CameraType = 4 Or m_CameraType = 9 Or m_CameraType = 10 Or m_CameraType = 11 Or m_CameraType = 12 Then
+        If m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_320LAN Or m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_640LAN _
+        Or m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_320LAN2 Or m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_640LAN2 _
+        Or m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_320LAN3 Or m_CameraType = ARTCAM_CAMERATYPE.ARTCAM_CAMERATYPE_640LAN3 Then
             m_ArtCam.Close()
 
             ipset.GetAddress(ipaddress, 4)
