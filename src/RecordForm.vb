@@ -48,7 +48,7 @@ Public Class RecordForm
                 End If
             End If
 
-            Dim sfd As SaveFileDialog = CType(m_MainFrom.GetFileHeader(comboBoxRec.SelectedIndex), SaveFileDialog)
+            Dim sfd As SaveFileDialog = m_MainFrom.GetFileHeader(comboBoxRec.SelectedIndex)
             If Not m_bRun Then
                 If sfd.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     Dim s As String = sfd.FileName
@@ -59,15 +59,10 @@ Public Class RecordForm
                     Select Case comboBoxRec.SelectedIndex
                         Case 1
                             s += "_D_M.raw"
-                            Exit Select
                         Case 2
                             s += ".avi"
-                            Exit Select
                         Case 3
                             s += "_T_M.dat"
-                            Exit Select
-                        Case Else
-                            Exit Select
                     End Select
                     sb.Append(s)
 

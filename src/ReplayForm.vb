@@ -519,7 +519,6 @@ Public Class ReplayForm
         ' height 480, row 479 lands at offset 0.
         For y = uHeight - 1 To 0 Step -1
             For x As Integer = 0 To m_DisplayWidthSize - 1
-                Const Byte1 As Integer = 1
                 ' The same padded stride is used for source and target, so the file rows must
                 ' already carry the 4-byte padding.
                 Dim w As Integer = y * m_DisplayWidthSize
@@ -528,7 +527,7 @@ Public Class ReplayForm
 
                 Marshal.WriteByte(pBeforas, pos, wReadData)
 
-                pos += Byte1
+                pos += 1
                 '最大・最小温度
                 If (m_lConvertMono = 3 And wReadData > Nothing) Then
                     m_pLongsrc(sum) = wReadData

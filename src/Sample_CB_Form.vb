@@ -393,14 +393,10 @@ Public Class Sample_CB_Form
 
         Dim pColor_Src As IntPtr
         Dim pColor_Dst As IntPtr
-        Dim ByteStep As Integer
         Dim iCount As Integer
 
         Dim bData() As Byte
         Dim sData() As Short
-
-        Dim lWidth As Long
-        Dim lHeight As Long
 
         Dim lColorMin As Long
         Dim lColorMax As Long

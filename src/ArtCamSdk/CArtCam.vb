@@ -118,7 +118,7 @@ Namespace ArtCamSdk
         Protected Function IsValid(ByVal p As IntPtr) As Boolean
 
             ' Any nonzero pointer counts as valid.
-            Return IIf(p.Equals(IntPtr.Zero), False, True)
+            Return Not p.Equals(IntPtr.Zero)
 
         End Function
 
