@@ -436,14 +436,14 @@ Public Class ReplayForm
 
         If (m_lConvertMono = 1) Then
             '16bppの双極子から8ビットモノクロ化作成
-            If (lDeltaTemp <> Nothing) Then
+            If (lDeltaTemp <> 0) Then
                 For dw = 0 To (m_DisplaySize - 1)
                     lReadData = Marshal.ReadInt16(pd, (dw * 2))
                     ' Linear stretch of min..max to 0..255. Example: min 100, max 300, value 200
                     ' gives 100*255/200 = 127.5, stored in a Long as 128.
                     lNewData = ((lReadData - lMinTemp) * Byte.MaxValue) / lDeltaTemp
-                    If (lNewData <= Nothing) Then
-                        lNewData = Nothing
+                    If (lNewData <= 0) Then
+                        lNewData = 0
                     End If
                     If (lNewData >= 256) Then
                         lNewData = Byte.MaxValue
@@ -457,15 +457,14 @@ Public Class ReplayForm
             End If
         ElseIf (m_lConvertMono = 2) Then
             '32bppの相対双極子から8ビットモノクロ化作成
-            If (fDeltaTemp <> Nothing) Then
+            If (fDeltaTemp <> 0) Then
                 For dw = 0 To (m_DisplaySize - 1)
                     fReadData = m_MainFrom.GetByteToSingle(pd, dw)
                     fNewData = ((fReadData - fMinTemp) * Byte.MaxValue) / fDeltaTemp
-                    wWriteData = Nothing
                     ' A negative reading maps to 0. Otherwise a result above 255 is capped and the
                     ' rest is rounded by CByte.
-                    If (fReadData < Nothing) Then
-                        wWriteData = Nothing
+                    If (fReadData < 0) Then
+                        wWriteData = 0
                     ElseIf (fNewData > Byte.MaxValue) Then
                         wWriteData = Byte.MaxValue
                     Else
@@ -479,12 +478,12 @@ Public Class ReplayForm
             End If
         ElseIf (m_lConvertMono = 3) Then
             '32bppの絶対双極子から8ビットモノクロ化作成
-            If (lDeltaTemp <> Nothing) Then
+            If (lDeltaTemp <> 0) Then
                 For dw = 0 To (m_DisplaySize - 1)
                     lReadData = m_pLongsrc(dw)
                     lNewData = ((lReadData - lMinTemp) * Byte.MaxValue) / lDeltaTemp
-                    If (lNewData <= Nothing) Then
-                        lNewData = Nothing
+                    If (lNewData <= 0) Then
+                        lNewData = 0
                     End If
                     If (lNewData >= 256) Then
                         lNewData = Byte.MaxValue
@@ -505,7 +504,7 @@ Public Class ReplayForm
 #Region "上下反転表示"
     Private Function replaceDisplayUpper(ByVal srcBuf As Byte()) As Integer
         Dim y, sum, pos As Integer
-        Dim pBeforas As IntPtr = m_BitmapData.Scan0
+        Dim pDst As IntPtr = m_BitmapData.Scan0
 
         If m_lConvertMono = 3 Then
             ' A pixel's long can have four nonzero bytes, so the array holds every byte of the frame.
@@ -525,11 +524,11 @@ Public Class ReplayForm
 
                 Dim wReadData As Byte = srcBuf(w + x)
 
-                Marshal.WriteByte(pBeforas, pos, wReadData)
+                Marshal.WriteByte(pDst, pos, wReadData)
 
                 pos += 1
                 '最大・最小温度
-                If (m_lConvertMono = 3 And wReadData > Nothing) Then
+                If (m_lConvertMono = 3 And wReadData > 0) Then
                     m_pLongsrc(sum) = wReadData
                     sum += 1
                 End If
