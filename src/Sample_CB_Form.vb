@@ -819,15 +819,15 @@ Public Class Sample_CB_Form
     End Sub
     '------------------
 
-    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuScale1x.Click
+    Private Sub MenuScale1x_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuScale1x.Click
         OnChangeScale(1)
     End Sub
 
-    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuScale2x.Click
+    Private Sub MenuScale2x_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuScale2x.Click
         OnChangeScale(2)
     End Sub
 
-    Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuScale3x.Click
+    Private Sub MenuScale3x_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuScale3x.Click
         OnChangeScale(3)
     End Sub
 
